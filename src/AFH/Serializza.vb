@@ -123,6 +123,7 @@ Namespace AFH
                 ' the file.
                 SerializzatoreBinario.Serialize(FlussoMemoria, serData)
                 FlussoMemoria.WriteTo(FlussoFile)
+                FlussoFile.SetLength(FlussoMemoria.Length)
 
             Catch ex As Exception
                 Serializzazione = False
